@@ -326,8 +326,8 @@ Module GenerujDokumenty
                 End If
 
                 ' This runs after the row is written and ile is incremented, so in demo mode the
-                ' loop stops with six data rows in the file.
-                If demo And ile > 5 Then Exit For
+                ' loop stops with five data rows in the file.
+                If demo And ile >= 5 Then Exit For
 
                 ' / is floating division and \ is integer division, so the two match only when ile
                 ' is a multiple of 10. At ile = 20 both give 2; at ile = 15 they give 1.5 and 1.
@@ -372,7 +372,7 @@ Module GenerujDokumenty
 
             Dim napis As String = ""
             Dim fnapis As String = JK_LastChar(Rejestr_Odczytaj("Ścieżka do folderu plików eksportu", False), "\")
-            Dim file As New IO.StreamWriter((fnapis & "Wyposazenie_" & Format(Now(), "yyyyMMdd_HHmmss") & ".csv").ToString, False, kodowanie)
+            Dim file As New IO.StreamWriter((fnapis & "SrodkiTrwale_" & Format(Now(), "yyyyMMdd_HHmmss") & ".csv").ToString, False, kodowanie)
             napis = "Kod;Atrybut;Wartosc;Aktualizuj"
             file.WriteLine(napis)
             file.Flush()
@@ -403,7 +403,7 @@ Module GenerujDokumenty
                     file.Flush()
                 End If
 
-                If demo And ile > 5 Then Exit For
+                If demo And ile >= 5 Then Exit For
 
                 If (ile / 10) = (ile \ 10) Then JK_Redukuj_Pamiec()
 
@@ -484,7 +484,7 @@ Module GenerujDokumenty
                     file.Flush()
                 End If
 
-                If demo And ile > 5 Then Exit For
+                If demo And ile >= 5 Then Exit For
 
                 If (ile / 10) = (ile \ 10) Then JK_Redukuj_Pamiec()
 
@@ -560,7 +560,7 @@ Module GenerujDokumenty
 
                 For Each row As DataRow In pozycje.Rows
                     ile = ile + 1
-                    Komun("     Kontrahent:" & row.Item("Twr_Kod") & "   atrybutut:" & row.Item("DeA_Kod"))
+                    Komun("     Towar:" & row.Item("Twr_Kod") & "   atrybutut:" & row.Item("DeA_Kod"))
                     napis = "" & """" & row.Item("Twr_Kod") & """;""" & row.Item("DeA_Kod") & """;""" & row.Item("TwA_WartoscTxt") & """;" & "0"
 
                     If napis.Trim <> "" Then
@@ -568,7 +568,7 @@ Module GenerujDokumenty
                         file.Flush()
                     End If
 
-                    If demo And ile > 5 Then Exit For
+                    If demo And ile >= 5 Then Exit For
 
                     If (ile / 10) = (ile \ 10) Then JK_Redukuj_Pamiec()
 
@@ -591,7 +591,7 @@ Module GenerujDokumenty
 
                 For Each row As DataRow In pozycje.Rows
                     ile = ile + 1
-                    Komun("     Kontrahent:" & row.Item("Twr_Kod") & "   atrybutut:" & row.Item("DeA_Kod"))
+                    Komun("     Towar:" & row.Item("Twr_Kod") & "   atrybutut:" & row.Item("DeA_Kod"))
                     napis = "" & """" & row.Item("Twr_Kod") & """;""" & row.Item("DeA_Kod") & """;""" & row.Item("TwA_WartoscTxt") & """;" & "0"
 
                     If napis.Trim <> "" Then
@@ -599,7 +599,7 @@ Module GenerujDokumenty
                         file.Flush()
                     End If
 
-                    If demo And ile > 5 Then Exit For
+                    If demo And ile >= 5 Then Exit For
 
                     If (ile / 10) = (ile \ 10) Then JK_Redukuj_Pamiec()
 
@@ -666,7 +666,7 @@ Module GenerujDokumenty
 
                     ' & "" turns a DBNull into an empty string before the comparison. The element
                     ' is deleted only when Skasuj is "1".
-                    If dte.Rows.Item(0).Item("Skasuj") & "" = "1" Then
+                    If row.Item("Skasuj") & "" = "1" Then
                         Komun("#P         Ksuję wartość " & row.Item("Wartosc").ToString.Trim & " z listy!")
                         Tabela_WykonajPolecenie("delete CDN.DefAtrElem where DAE_DeAId = " & dt.Rows.Item(0).Item("Dea_DeaID") & " and DAE_Wartosc = '" & row.Item("Wartosc").ToString.Trim.Replace("'", "''") & "' ", False, 0)
                     Else
@@ -682,9 +682,9 @@ Module GenerujDokumenty
             ile = ile + 1
             JK_Redukuj_Pamiec()
 
-            ' ile is incremented before this test, so in demo mode three rows are processed before
+            ' ile is incremented before this test, so in demo mode two rows are processed before
             ' the loop exits. The flag tested here is _Czy_Wersja_Demo, not demo.
-            If ile > 2 And _Czy_Wersja_Demo Then Exit For
+            If ile >= 2 And _Czy_Wersja_Demo Then Exit For
 
         Next
 
@@ -768,7 +768,7 @@ Module GenerujDokumenty
 
                             TwrKntAtrybut.Wartosc = row.Item("Wartosc").ToString.Trim
 
-                            Komun("         = Towar:" & row.Item("Kod").ToString.Trim.ToUpper & "   atrybut:" & row.Item("Atrybut").ToString.Trim & "    wartość:" & TwrAtrybut.Wartosc)
+                            Komun("         = Towar:" & row.Item("Kod").ToString.Trim.ToUpper & "   atrybut:" & row.Item("Atrybut").ToString.Trim & "    wartość:" & TwrKntAtrybut.Wartosc)
                             ile = ile + 1
 
                         Catch ex As Exception
@@ -888,7 +888,7 @@ Module GenerujDokumenty
 
                             TwrAtrybut.Wartosc = row.Item(col.ColumnName.Trim).ToString.Trim
 
-                            Komun("        atrybut:" & TwrAtrybut.Wartosc & "    wartość:" & TwrAtrybut.Wartosc)
+                            Komun("        atrybut:" & col.ColumnName.Trim & "    wartość:" & TwrAtrybut.Wartosc)
                             ile = ile + 1
 
                         Catch ex As Exception
@@ -1327,9 +1327,9 @@ Module GenerujDokumenty
             Komun("     Kontrahent:" & row.Item("Kod").ToString.Trim.ToUpper & "   atrybut:" & row.Item("Atrybut").ToString.Trim & "    wartość:" & row.Item("Wartosc").ToString.Trim)
 
             Try
-                ' The lookup column comes from Co_Zawiera_Kolumna_Kod. The code is upper-cased,
-                ' and quotes are doubled.
-                Kontrahent = JK_OPT_Sesja.CreateObject("CDN.Kontrahenci").Item(Co_Zawiera_Kolumna_Kod & " = '" & row.Item("Kod").ToString.Trim.ToUpper.Replace("'", "''") & "'")
+                ' The contractor is looked up by Knt_Kod. The code is upper-cased, and quotes are
+                ' doubled.
+                Kontrahent = JK_OPT_Sesja.CreateObject("CDN.Kontrahenci").Item("Knt_Kod = '" & row.Item("Kod").ToString.Trim.ToUpper.Replace("'", "''") & "'")
 
                 KntAtrybuty = Kontrahent.Atrybuty
 
@@ -1429,7 +1429,7 @@ Module GenerujDokumenty
 
             Try
 
-                Kontrahent = JK_OPT_Sesja.CreateObject("CDN.Kontrahenci").Item(Co_Zawiera_Kolumna_Kod & " = '" & row.Item("Kod").ToString.Trim.ToUpper.Replace("'", "''") & "'")
+                Kontrahent = JK_OPT_Sesja.CreateObject("CDN.Kontrahenci").Item("Knt_Kod = '" & row.Item("Kod").ToString.Trim.ToUpper.Replace("'", "''") & "'")
 
                 KntAtrybuty = Kontrahent.Atrybuty
 
@@ -1508,7 +1508,7 @@ Module GenerujDokumenty
                 End Try
 
             Catch ex As Exception
-                Komun("#C     Brak Wyposażenia:" & row.Item("Kod").ToString.Trim.ToUpper)
+                Komun("#C     Brak Kontrahenta:" & row.Item("Kod").ToString.Trim.ToUpper)
             End Try
 
         Next

@@ -71,3 +71,33 @@ Public Module Pomocnik
     End Function
 
 End Module
+
+Public Module Arkusze
+
+    ''' <summary>A sheet as the Excel driver gives it: the first row holds the column names.</summary>
+    Public Function Arkusz(ParamArray wiersze()() As Object) As DataTable
+        Dim tabela As New DataTable
+        For Each nazwa In wiersze(0)
+            tabela.Columns.Add(nazwa.ToString, GetType(Object))
+        Next
+        For Each wiersz In wiersze.Skip(1)
+            tabela.Rows.Add(wiersz)
+        Next
+        Return tabela
+    End Function
+
+    ''' <summary>Imports the sheet in the main window with the mode's radio button checked.</summary>
+    Public Sub Importuj(okno As JK_OPT_Atrybuty.Form1, tryb As RadioButton, arkusz As DataTable)
+        JK_OPT_Atrybuty.GenerujDokumenty.__Data = arkusz
+        tryb.Checked = True
+        okno.Button_Zapisz.Enabled = True
+        okno.Button_Zapisz.PerformClick()
+    End Sub
+
+    ''' <summary>The first value of a query on the demo company's database, as text ("" when none).</summary>
+    Public Function Wartosc(sql As String) As String
+        Dim tabela As DataTable = Baza(sql)
+        Return If(tabela.Rows.Count = 0, "", tabela.Rows(0)(0).ToString)
+    End Function
+
+End Module
