@@ -10,7 +10,8 @@ Public Module JK_Rejestry
 
     ''' <summary>The program's key; _Wspolny: the one shared by all users of the machine.</summary>
     Private Function Klucz(_Wspolny As Boolean) As RegistryKey
-        Return If(_Wspolny, Registry.LocalMachine, Registry.CurrentUser).CreateSubKey("Software\JK\" & Application.ProductName)
+        Dim program As String = If(Reflection.Assembly.GetEntryAssembly(), Reflection.Assembly.GetExecutingAssembly()).GetName().Name
+        Return If(_Wspolny, Registry.LocalMachine, Registry.CurrentUser).CreateSubKey("Software\JK\" & program)
     End Function
 
     Public Sub Rejestr_Zapisz(_Nazwa As String, _Wartosc As String, _Wspolny As Boolean)

@@ -275,12 +275,13 @@ Module GenerujDokumenty
 
         Try
 
-            ' On .NET Framework, Encoding.Default is the system ANSI code page. Any setting other
-            ' than "UTF-8" keeps it. Encoding.UTF8 makes StreamWriter write a byte order mark.
+            ' "Windows 1250" is code page 1250 on any system (Encoding.Default is the system's ANSI
+            ' code page, 1250 only on a Polish Windows). Any other setting than the two keeps
+            ' Encoding.Default. Encoding.UTF8 makes StreamWriter write a byte order mark.
             Dim kodowanie As System.Text.Encoding = System.Text.Encoding.Default
             Select Case Rejestr_Odczytaj("Kodowanie pliku eksportu (csv)", False)
                 Case "Windows 1250"
-                    kodowanie = System.Text.Encoding.Default
+                    kodowanie = System.Text.Encoding.GetEncoding(1250)
                 Case "UTF-8"
                     kodowanie = System.Text.Encoding.UTF8
             End Select
@@ -365,7 +366,7 @@ Module GenerujDokumenty
             Dim kodowanie As System.Text.Encoding = System.Text.Encoding.Default
             Select Case Rejestr_Odczytaj("Kodowanie pliku eksportu (csv)", False)
                 Case "Windows 1250"
-                    kodowanie = System.Text.Encoding.Default
+                    kodowanie = System.Text.Encoding.GetEncoding(1250)
                 Case "UTF-8"
                     kodowanie = System.Text.Encoding.UTF8
             End Select
@@ -439,7 +440,7 @@ Module GenerujDokumenty
             Dim kodowanie As System.Text.Encoding = System.Text.Encoding.Default
             Select Case Rejestr_Odczytaj("Kodowanie pliku eksportu (csv)", False)
                 Case "Windows 1250"
-                    kodowanie = System.Text.Encoding.Default
+                    kodowanie = System.Text.Encoding.GetEncoding(1250)
                 Case "UTF-8"
                     kodowanie = System.Text.Encoding.UTF8
             End Select
@@ -519,7 +520,7 @@ Module GenerujDokumenty
             Dim kodowanie As System.Text.Encoding = System.Text.Encoding.Default
             Select Case Rejestr_Odczytaj("Kodowanie pliku eksportu (csv)", False)
                 Case "Windows 1250"
-                    kodowanie = System.Text.Encoding.Default
+                    kodowanie = System.Text.Encoding.GetEncoding(1250)
                 Case "UTF-8"
                     kodowanie = System.Text.Encoding.UTF8
             End Select

@@ -5,7 +5,7 @@ Public Class StartTests
 
     <Fact>
     Public Sub Start_lists_the_companies_shows_the_licence_and_reads_the_parameters()
-        Microsoft.Win32.Registry.CurrentUser.DeleteSubKeyTree("Software\JK\" & Application.ProductName, False)
+        Microsoft.Win32.Registry.CurrentUser.DeleteSubKeyTree("Software\JK\" & If(Reflection.Assembly.GetEntryAssembly(), GetType(JK_Rejestry).Assembly).GetName().Name, False)
         Dim okno = Okno_Glowne()
         Assert.Equal({"Firma Demo", "Firma Archiwalna"}, okno.ComboBox_Bazy_Wielofirmowosc.Items.Cast(Of String))
         Assert.Contains(_Licencja_Wersja, okno.Text)
