@@ -19,9 +19,10 @@ Public Module Pomocnik
         Return folder
     End Function
 
-    ''' <summary>The main window on fresh data, made and shown as the program does (My.Forms.Form1).</summary>
+    ''' <summary>The main window on fresh data and an empty log, made and shown as the program does (My.Forms.Form1).</summary>
     Public Function Okno_Glowne() As Form1
         Nowe_Dane()
+        Form_Status.Lista.Items.Clear()
         If JK_OPT_Atrybuty.My.MyProject.Forms.Form1 IsNot Nothing Then JK_OPT_Atrybuty.My.MyProject.Forms.Form1.Dispose()
         JK_OPT_Atrybuty.My.MyProject.Forms.Form1 = Nothing
         Dim okno As Form1 = JK_OPT_Atrybuty.My.MyProject.Forms.Form1
@@ -29,11 +30,11 @@ Public Module Pomocnik
         Return okno
     End Function
 
-    ''' <summary>Answers the next window of type T that opens, as a user would.</summary>
+    ''' <summary>Answers the newest window of type T once it is open, as a user would.</summary>
     Public Sub Odpowiedz(Of T As Form)(odpowiedz As Action(Of T))
         Dim zegar As New Timer With {.Interval = 50}
         AddHandler zegar.Tick, Sub()
-                                   Dim okno As T = Application.OpenForms.OfType(Of T).FirstOrDefault(Function(f) f.Visible)
+                                   Dim okno As T = Application.OpenForms.OfType(Of T).LastOrDefault(Function(f) f.Visible)
                                    If okno Is Nothing Then Return
                                    zegar.Dispose()
                                    odpowiedz(okno)
