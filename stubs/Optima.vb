@@ -10,7 +10,8 @@ Namespace CDNBase
 
         Public Const Katalog_Konfiguracji As String = "CDN_KNF_Konfiguracja"
 
-        ''' <summary>Logs the operator into the company of that name in the configuration catalog.</summary>
+        ''' <summary>Logs the operator into the company of that name in the configuration catalog, whose
+        ''' database must open.</summary>
         Public Function Login(Operator_Kod As String, Haslo As String, Firma As String) As Login
             Using polaczenie As New SqlClient.SqlConnection("Initial Catalog=" & Katalog_Konfiguracji)
                 polaczenie.Open()
@@ -22,6 +23,9 @@ Namespace CDNBase
                 baza.Parameters.AddWithValue("@firma", Firma)
                 Dim katalog As Object = baza.ExecuteScalar()
                 If katalog Is Nothing OrElse IsDBNull(katalog) Then Throw New Exception("Brak firmy: " & Firma)
+                Using baza_firmy As New SqlClient.SqlConnection("Initial Catalog=" & katalog.ToString)
+                    baza_firmy.Open()
+                End Using
                 Return New Login With {.Katalog = katalog.ToString}
             End Using
         End Function

@@ -93,4 +93,60 @@ Public Class ImportTests
         Assert.Equal("Usługi", Knt("KNT003", "BRANZA"))
     End Sub
 
+
+    <Fact>
+    Public Sub Unknown_codes_and_attributes_are_logged_and_the_next_row_still_imported()
+        Importuj(Okno, Okno.RadioButton_Towary_Pionowo, Arkusz({"Kod", "Atrybut", "Wartosc"}, {"NIEMA", "KOLOR", "Biały"}, {"TWR002", "NIEMA", "1"}, {"TWR002", "KOLOR", "Biały"}))
+        Assert.Contains("Brak definicji towaru:NIEMA", Log())
+        Assert.Contains("Brak definicji atrybutu:NIEMA", Log())
+        Assert.Equal("Biały", Twr("TWR002", "KOLOR"))
+        Importuj(Okno, Okno.RadioButton_Kontrahenta_Poziomo, Arkusz({"Kod", "BRANZA", "Aktualizuj"}, {"NIEMA", "Handel", "0"}, {"KNT003", "Handel", "0"}))
+        Assert.Contains("Brak Kontrahenta:NIEMA", Log())
+        Assert.Equal("Handel", Knt("KNT003", "BRANZA"))
+    End Sub
+
+    <Fact>
+    Public Sub Aktualizuj_other_than_1_leaves_an_existing_value()
+        Importuj(Okno, Okno.RadioButton_Wyp_Pionowo, Arkusz({"Kod", "Atrybut", "Wartosc", "Aktualizuj"}, {"WYP/001", "LOKALIZACJA", "Piwnica", "0"}))
+        Assert.Equal("Biuro 12", SrA("Wyposazenie", "WYP/001", "LOKALIZACJA"))
+        Importuj(Okno, Okno.RadioButton_Kontrahenta_Pionowo, Arkusz({"Kod", "Atrybut", "Wartosc", "Aktualizuj"}, {"KNT001", "BRANZA", "Handel", ""}, {"KNT002", "DATA_UMOWY", "2024-02-01", "1"}))
+        Assert.Equal("Budownictwo", Knt("KNT001", "BRANZA"))
+        Assert.Equal("81484", Knt("KNT002", "DATA_UMOWY"))
+    End Sub
+
+    <Fact>
+    Public Sub DodajKolejny_TAK_adds_another_entry()
+        Importuj(Okno, Okno.RadioButton_Towary_Pionowo, Arkusz({"Kod", "Atrybut", "Wartosc", "DodajKolejny"}, {"TWR001", "KOLOR", "Biały", "tak"}, {"TWR001", "KOLOR", "Szary", DBNull.Value}))
+        Assert.Equal(2, Baza("SELECT TwA_WartoscTxt FROM CDN.TwrAtrybuty WHERE TwA_TwrId = 1 AND TwA_DeAId = 1").Rows.Count)
+    End Sub
+
+    <Fact>
+    Public Sub A_list_value_already_there_is_skipped()
+        Importuj(Okno, Okno.RadioButton_Import_Lista, Arkusz({"Atrybut", "Wartosc", "Skasuj"}, {"KATEGORIA", "Narzędzia", "0"}, {"KOLOR", "Biały", "0"}))
+        Assert.Equal(2, Baza("SELECT * FROM CDN.DefAtrElem").Rows.Count)
+        Assert.Contains("Pomijam wartość bo już była dopisana!", Log())
+        Assert.Contains("nie jest typu LISTA :KOLOR", Log())
+    End Sub
+
+    <Fact>
+    Public Sub The_demo_stops_where_its_message_says()
+        Importuj(Okno, Okno.RadioButton_Import_Lista, Arkusz({"Atrybut", "Wartosc", "Skasuj"}, {"KATEGORIA", "A", "0"}, {"KATEGORIA", "B", "0"}, {"KATEGORIA", "C", "0"}))
+        Assert.Equal("A, B", String.Join(", ", Baza("SELECT DAE_Wartosc FROM CDN.DefAtrElem WHERE DAE_Lp > 2 ORDER BY DAE_Lp").Rows.Cast(Of DataRow).Select(Function(r) r(0))))
+        Importuj(Okno, Okno.RadioButton_Towaru_Kontrahenta, Arkusz({"Kod", "BRANZA"}, {"KNT002", "Handel"}, {"KNT003", "Handel"}))
+        Assert.Equal("", Knt("KNT003", "BRANZA"))
+    End Sub
+
+    <Fact>
+    Public Sub A_company_without_its_database_logs_in_with_a_message_and_imports_nothing()
+        Okno.ComboBox_Bazy_Wielofirmowosc.SelectedItem = "Firma Archiwalna"
+        Dim komunikat As String = Nothing
+        Odpowiedz(Of JK_Bibliotekax_4.JK_Form_Komunikat)(Sub(k)
+                                                             komunikat = Tekst_Komunikatu(k)
+                                                             Kliknij(k, "OK")
+                                                         End Sub)
+        Importuj(Okno, Okno.RadioButton_Towary_Pionowo, Arkusz({"Kod", "Atrybut", "Wartosc"}, {"TWR003", "KOLOR", "Biały"}))
+        Assert.Contains("CDN_Firma_Archiwalna", komunikat)
+        Assert.Equal("", Twr("TWR003", "KOLOR"))
+    End Sub
+
 End Class
