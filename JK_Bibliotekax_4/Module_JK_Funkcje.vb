@@ -1,7 +1,9 @@
 Public Module Module_JK_Funkcje
 
-    ''' <summary>The text, ending with the given character (added when it does not).</summary>
+    ''' <summary>The text, ending with the given character (added when it does not). "\", the
+    ''' separator of a path, stands for this system's own.</summary>
     Public Function JK_LastChar(_Tekst As String, _Znak As String) As String
+        If _Znak = "\" Then _Znak = IO.Path.DirectorySeparatorChar
         If _Tekst.EndsWith(_Znak) Then Return _Tekst
         Return _Tekst & _Znak
     End Function

@@ -24,6 +24,7 @@ Public Module Module_Komunikat
             okno.BackColor = If(_Tlo = _Tlo.Czerwone, Color.MistyRose, Color.AliceBlue)
             okno.Ikona.Image = If(_Ikona = _Ikona.Blad, SystemIcons.Error, SystemIcons.Question).ToBitmap
             okno.Tekst.Text = _Tekst.Replace("||", vbCrLf).Trim
+            okno.ClientSize = New Size(Math.Max(320, okno.Tekst.Right + 20), Math.Max(okno.Ikona.Bottom, okno.Tekst.Bottom) + 12 + okno.Przyciski.Height)
             Dim wynik As JK_Komunikat_DialogResult_Enum = JK_Komunikat_DialogResult_Enum.Anuluj
             For Each przycisk In {(_Przycisk1, JK_Komunikat_DialogResult_Enum.Tak), (_Przycisk2, JK_Komunikat_DialogResult_Enum.Nie), (_Przycisk3, JK_Komunikat_DialogResult_Enum.Anuluj)}
                 If przycisk.Item1 <> "" Then
@@ -34,6 +35,7 @@ Public Module Module_Komunikat
                                             okno.Close()
                                         End Sub
                     okno.Przyciski.Controls.Add(b)
+                    okno.Przyciski.Controls.SetChildIndex(b, 0)
                 End If
             Next
             okno.ShowDialog(_Wlasciciel)
@@ -55,16 +57,13 @@ Public Class JK_Form_Komunikat
 
     Public ReadOnly Ikona As New PictureBox With {.Location = New Point(12, 12), .Size = New Size(32, 32)}
     Public ReadOnly Tekst As New Label With {.Location = New Point(56, 12), .AutoSize = True, .MaximumSize = New Size(420, 0)}
-    Public ReadOnly Przyciski As New FlowLayoutPanel With {.Dock = DockStyle.Bottom, .FlowDirection = FlowDirection.RightToLeft, .AutoSize = True}
+    Public ReadOnly Przyciski As New FlowLayoutPanel With {.Dock = DockStyle.Bottom, .FlowDirection = FlowDirection.RightToLeft, .Height = 36}
 
     Public Sub New()
         FormBorderStyle = FormBorderStyle.FixedDialog
         StartPosition = FormStartPosition.CenterScreen
         MaximizeBox = False
         MinimizeBox = False
-        AutoSize = True
-        AutoSizeMode = AutoSizeMode.GrowAndShrink
-        MinimumSize = New Size(320, 140)
         Controls.AddRange({Ikona, Tekst, Przyciski})
     End Sub
 
