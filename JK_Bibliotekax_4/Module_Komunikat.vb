@@ -24,6 +24,7 @@ Public Module Module_Komunikat
             okno.BackColor = If(_Tlo = _Tlo.Czerwone, Color.MistyRose, Color.AliceBlue)
             okno.Ikona.Image = If(_Ikona = _Ikona.Blad, SystemIcons.Error, SystemIcons.Question).ToBitmap
             okno.Tekst.Text = _Tekst.Replace("||", vbCrLf).Trim
+            okno.Tekst.Size = TextRenderer.MeasureText(okno.Tekst.Text, okno.Tekst.Font, New Size(420, 0), TextFormatFlags.WordBreak) + New Size(8, 8)
             okno.ClientSize = New Size(Math.Max(320, okno.Tekst.Right + 20), Math.Max(okno.Ikona.Bottom, okno.Tekst.Bottom) + 12 + okno.Przyciski.Height)
             Dim wynik As JK_Komunikat_DialogResult_Enum = JK_Komunikat_DialogResult_Enum.Anuluj
             For Each przycisk In {(_Przycisk1, JK_Komunikat_DialogResult_Enum.Tak), (_Przycisk2, JK_Komunikat_DialogResult_Enum.Nie), (_Przycisk3, JK_Komunikat_DialogResult_Enum.Anuluj)}
@@ -56,7 +57,7 @@ Public Class JK_Form_Komunikat
     Inherits Form
 
     Public ReadOnly Ikona As New PictureBox With {.Location = New Point(12, 12), .Size = New Size(32, 32)}
-    Public ReadOnly Tekst As New Label With {.Location = New Point(56, 12), .AutoSize = True, .MaximumSize = New Size(420, 0)}
+    Public ReadOnly Tekst As New Label With {.Location = New Point(56, 12)}
     Public ReadOnly Przyciski As New FlowLayoutPanel With {.Dock = DockStyle.Bottom, .FlowDirection = FlowDirection.RightToLeft, .Height = 36}
 
     Public Sub New()
