@@ -18,7 +18,7 @@ Public Class Form_Parametry
             Controls.Add(New Label With {.Text = grupa.Key, .Font = New Font(Font, FontStyle.Bold), .Location = New Point(10, y), .AutoSize = True})
             y += 24
             For Each parametr In grupa
-                Controls.Add(New Label With {.Text = parametr.Nazwa, .Location = New Point(20, y + 3), .Size = New Size(330, 20)})
+                Controls.Add(New Label With {.Text = parametr.Nazwa, .Location = New Point(20, y + 3), .Size = New Size(450, 20)})
                 Dim pole As Control
                 If parametr.Typ = MyApp_Par_Dodatkowe_Class.Par_Dodatkowy.MyApp_Par_Dodatkowe_Enum_Typ_Elementow.Text_ListBox Then
                     Dim lista As New ComboBox With {.DropDownStyle = ComboBoxStyle.DropDownList}
@@ -28,15 +28,15 @@ Public Class Form_Parametry
                 Else
                     pole = New TextBox With {.Text = Rejestr_Odczytaj(parametr.Nazwa, False)}
                 End If
-                pole.Location = New Point(360, y)
+                pole.Location = New Point(480, y)
                 pole.Width = 250
                 Controls.Add(pole)
                 Pola(parametr.Nazwa) = pole
                 y += 28
             Next
         Next
-        Dim zapisz As New Button With {.Text = "Zapisz", .Location = New Point(430, y + 10), .DialogResult = DialogResult.OK}
-        Dim anuluj As New Button With {.Text = "Anuluj", .Location = New Point(535, y + 10), .DialogResult = DialogResult.Cancel}
+        Dim zapisz As New Button With {.Text = "Zapisz", .Location = New Point(550, y + 10), .DialogResult = DialogResult.OK}
+        Dim anuluj As New Button With {.Text = "Anuluj", .Location = New Point(655, y + 10), .DialogResult = DialogResult.Cancel}
         AddHandler zapisz.Click, Sub()
                                      For Each pole In Pola
                                          Rejestr_Zapisz(pole.Key, pole.Value.Text, False)
@@ -45,7 +45,7 @@ Public Class Form_Parametry
         Controls.AddRange({zapisz, anuluj})
         AcceptButton = zapisz
         CancelButton = anuluj
-        ClientSize = New Size(620, y + 45)
+        ClientSize = New Size(740, y + 45)
     End Sub
 
 End Class

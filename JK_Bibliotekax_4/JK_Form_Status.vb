@@ -55,7 +55,7 @@ Public Module Module_JK_Status
 
     ''' <summary>Start (True) and end (False) of a long operation: wait cursor, status window up.</summary>
     Public Sub JK_Powiedz(_Wlacz As Boolean)
-        Application.UseWaitCursor = _Wlacz
+        Cursor.Current = If(_Wlacz, Cursors.WaitCursor, Cursors.Default)
         If _Wlacz AndAlso JK_Form_Status.Biezacy IsNot Nothing Then
             JK_Form_Status.Biezacy.Show()
             JK_Form_Status.Biezacy.BringToFront()
