@@ -18,7 +18,7 @@ Namespace SqlClient
             Me.ConnectionString = connectionString
         End Sub
 
-        Public Shared Function Folder_Danych() As String
+        Private Shared Function Folder_Danych() As String
             Dim folder As String = Environment.GetEnvironmentVariable("OPTIMA_SQL_DANE")
             If String.IsNullOrEmpty(folder) Then folder = IO.Path.Combine(IO.Path.GetDirectoryName(GetType(SqlConnection).Assembly.Location), "dane")
             Return folder
@@ -29,8 +29,9 @@ Namespace SqlClient
         Public Sub Open()
             Dim parametry As New Data.Common.DbConnectionStringBuilder With {.ConnectionString = ConnectionString}
             Dim katalog As String = If(parametry.ContainsKey("Initial Catalog"), parametry("Initial Catalog").ToString, "")
-            Dim plik As String = IO.Path.Combine(Folder_Danych(), katalog & ".db")
-            Dim skrypt As String = IO.Path.Combine(Folder_Danych(), katalog & ".sql")
+            Dim folder As String = Folder_Danych()
+            Dim plik As String = IO.Path.Combine(folder, katalog & ".db")
+            Dim skrypt As String = IO.Path.Combine(folder, katalog & ".sql")
             Dim nowy As Boolean = Not IO.File.Exists(plik)
             If katalog = "" Or (nowy And Not IO.File.Exists(skrypt)) Then
                 Throw New Exception("Cannot open database """ & katalog & """ requested by the login. The login failed.")

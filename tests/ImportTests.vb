@@ -141,7 +141,7 @@ Public Class ImportTests
         Okno.ComboBox_Bazy_Wielofirmowosc.SelectedItem = "Firma Archiwalna"
         Dim komunikat As String = Nothing
         Odpowiedz(Of JK_Bibliotekax_4.JK_Form_Komunikat)(Sub(k)
-                                                             komunikat = Tekst_Komunikatu(k)
+                                                             komunikat = k.Tekst.Text
                                                              Kliknij(k, "OK")
                                                          End Sub)
         Importuj(Okno, Okno.RadioButton_Towary_Pionowo, Arkusz({"Kod", "Atrybut", "Wartosc"}, {"TWR003", "KOLOR", "Biały"}))

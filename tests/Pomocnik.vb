@@ -52,10 +52,6 @@ Public Module Pomocnik
         Next
     End Sub
 
-    Public Function Tekst_Komunikatu(okno As JK_Bibliotekax_4.JK_Form_Komunikat) As String
-        Return okno.Tekst.Text
-    End Function
-
     ''' <summary>The rows of a query on the demo company's database.</summary>
     Public Function Baza(sql As String) As DataTable
         Using polaczenie As New SqlClient.SqlConnection("Initial Catalog=CDN_Firma_Demo")

@@ -21,7 +21,7 @@ Public Class StartTests
         Nowe_Dane(False)
         Dim komunikat As String = Nothing
         Odpowiedz(Of JK_Form_Komunikat)(Sub(k)
-                                            komunikat = Tekst_Komunikatu(k)
+                                            komunikat = k.Tekst.Text
                                             Kliknij(k, "OK")
                                         End Sub)
         Using okno As New Form
