@@ -147,13 +147,13 @@ Module GenerujDokumenty
 
                 End If
 
-                ' Errors from the final save are swallowed here and do not set
-                ' GenerujDokumenty_BLAD.
+                ' An error from the final save is shown and sets GenerujDokumenty_BLAD.
                 Try
                     Zapis_Sesji()
                     JK_Redukuj_Pamiec()
                 Catch ex As Exception
-
+                    GenerujDokumenty_BLAD = True
+                    Komun("#CBłąd zapisu do bazy! => " & ex.Message)
                 End Try
 
             Catch ex As Exception

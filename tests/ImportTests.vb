@@ -106,6 +106,21 @@ Public Class ImportTests
     End Sub
 
     <Fact>
+    Public Sub A_failed_final_save_is_shown_as_an_error()
+        ' Another reader of the company database keeps the save from committing (after the 30 s timeout).
+        Using czytelnik As New SqlClient.SqlConnection("Initial Catalog=CDN_Firma_Demo")
+            czytelnik.Open()
+            Call New SqlClient.SqlCommand("BEGIN TRANSACTION", czytelnik).ExecuteScalar()
+            Call New SqlClient.SqlCommand("SELECT COUNT(*) FROM CDN.Towary", czytelnik).ExecuteScalar()
+            JK_OPT_Atrybuty.GenerujDokumenty.GenerujDokumenty_BLAD = False
+            Importuj(Okno, Okno.RadioButton_Towary_Pionowo, Arkusz({"Kod", "Atrybut", "Wartosc"}, {"TWR003", "KOLOR", "Biały"}))
+        End Using
+        Assert.True(JK_OPT_Atrybuty.GenerujDokumenty.GenerujDokumenty_BLAD)
+        Assert.Contains("Błąd zapisu do bazy!", Log())
+        Assert.Equal("", Twr("TWR003", "KOLOR"))
+    End Sub
+
+    <Fact>
     Public Sub Aktualizuj_other_than_1_leaves_an_existing_value()
         Importuj(Okno, Okno.RadioButton_Wyp_Pionowo, Arkusz({"Kod", "Atrybut", "Wartosc", "Aktualizuj"}, {"WYP/001", "LOKALIZACJA", "Piwnica", "0"}))
         Assert.Equal("Biuro 12", SrA("Wyposazenie", "WYP/001", "LOKALIZACJA"))
