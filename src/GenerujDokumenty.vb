@@ -950,10 +950,10 @@ Module GenerujDokumenty
                 Try
                     SrodekTrwaly_Atrybut = SrodekTrwaly_Atrybuty.Item("SrA_DeAId=" & atrybutDef.ID)
 
-                    ' The Aktualizuj column must exist. An existing value is overwritten only when
-                    ' it holds "1". Any exception in this Try, including a missing column, sends
-                    ' the row to the add-new branch below.
-                    If row.Item("Aktualizuj").ToString.Trim = "1" Then
+                    ' An existing value is overwritten only when the Aktualizuj column holds "1".
+                    ' Without that column it is kept. Any exception in this Try sends the row to
+                    ' the add-new branch below.
+                    If __Data.Columns.Contains("Aktualizuj") AndAlso row.Item("Aktualizuj").ToString.Trim = "1" Then
 
                         ' IsNumeric follows the current culture. A numeric value has its comma
                         ' changed to a dot, so "12,5" is stored as "12.5".
@@ -1057,7 +1057,7 @@ Module GenerujDokumenty
                             Try
                                 SrodekTrwaly_Atrybut = SrodekTrwaly_Atrybuty.Item("SrA_DeAId=" & atrybutDef.ID)
 
-                                If row.Item("Aktualizuj").ToString.Trim = "1" Then
+                                If __Data.Columns.Contains("Aktualizuj") AndAlso row.Item("Aktualizuj").ToString.Trim = "1" Then
 
 
                                     If IsNumeric(row.Item(col.ColumnName.Trim).ToString.Trim) Then
@@ -1151,7 +1151,7 @@ Module GenerujDokumenty
                     ' An existing value is changed only when Aktualizuj is "1". Exported files
                     ' always write "0" in that column, so re-importing an export leaves existing
                     ' values as they are.
-                    If row.Item("Aktualizuj").ToString.Trim = "1" Then
+                    If __Data.Columns.Contains("Aktualizuj") AndAlso row.Item("Aktualizuj").ToString.Trim = "1" Then
 
                         If IsNumeric(row.Item("Wartosc").ToString.Trim) Then
                             Wyposazenie_Atrybut.Wartosc = row.Item("Wartosc").ToString.Trim.Replace(",", ".")
@@ -1249,7 +1249,7 @@ Module GenerujDokumenty
 
                             Try
                                 Wyposazenie_Atrybut = Wyposazenie_Atrybuty.Item("SrA_DeAId=" & atrybutDef.ID)
-                                If row.Item("Aktualizuj").ToString.Trim = "1" Then
+                                If __Data.Columns.Contains("Aktualizuj") AndAlso row.Item("Aktualizuj").ToString.Trim = "1" Then
                                     If IsNumeric(row.Item(col.ColumnName.Trim).ToString.Trim) Then
                                         Wyposazenie_Atrybut.Wartosc = row.Item(col.ColumnName.Trim).ToString.Trim.Replace(",", ".")
                                     Else
@@ -1342,7 +1342,7 @@ Module GenerujDokumenty
                     KntAtrybut = KntAtrybuty.Item("KnA_DeAId=" & atrybutDef.ID)
                     ' An existing value is overwritten only when Aktualizuj is "1". A new
                     ' attribute, in the Catch branch, is always written.
-                    If row.Item("Aktualizuj").ToString.Trim = "1" Then
+                    If __Data.Columns.Contains("Aktualizuj") AndAlso row.Item("Aktualizuj").ToString.Trim = "1" Then
                         ' The numeric test comes first, so a purely numeric value in a Format = 4
                         ' attribute is stored as a number and never converted to a date.
                         If IsNumeric(row.Item("Wartosc").ToString.Trim) Then
@@ -1448,7 +1448,7 @@ Module GenerujDokumenty
                             Try
 
                                 KntAtrybut = KntAtrybuty.Item("KnA_DeAId=" & atrybutDef.ID)
-                                If row.Item("Aktualizuj").ToString.Trim = "1" Then
+                                If __Data.Columns.Contains("Aktualizuj") AndAlso row.Item("Aktualizuj").ToString.Trim = "1" Then
                                     If IsNumeric(row.Item(col.ColumnName.Trim).ToString.Trim) Then
                                         KntAtrybut.Wartosc = row.Item(col.ColumnName.Trim).ToString.Trim.Replace(",", ".")
                                     ElseIf atrybutDef.Format = 4 Then
