@@ -273,6 +273,7 @@ Module GenerujDokumenty
             Komun("#PWersja demo eksportuje tylko 5 wyposażeń posiadających atrybuty!")
         End If
 
+        Dim file As IO.StreamWriter = Nothing
         Try
 
             ' "Windows 1250" is code page 1250 on any system (Encoding.Default is the system's ANSI
@@ -291,7 +292,7 @@ Module GenerujDokumenty
             ' The name includes the time down to the second, and the writer does not append. Two
             ' exports of the same kind in the same second share one file, and the second replaces
             ' the first.
-            Dim file As New IO.StreamWriter((fnapis & "Wyposazenie_" & Format(Now(), "yyyyMMdd_HHmmss") & ".csv").ToString, False, kodowanie)
+            file = New IO.StreamWriter((fnapis & "Wyposazenie_" & Format(Now(), "yyyyMMdd_HHmmss") & ".csv").ToString, False, kodowanie)
             napis = "Kod;Atrybut;Wartosc;Aktualizuj"
             file.WriteLine(napis)
             file.Flush()
@@ -316,10 +317,10 @@ Module GenerujDokumenty
             For Each row As DataRow In pozycje.Rows
                 ile = ile + 1
                 Komun("     Wyposażenie:" & row.Item("Wyp_NrInwent") & "   atrybutut:" & row.Item("DeA_Kod"))
-                ' Each field is wrapped in double quotes and separated by ';'. The last column is
-                ' always "0", so these files match the vertical import layout and do not overwrite
-                ' existing values when imported.
-                napis = "" & """" & row.Item("Wyp_NrInwent") & """;""" & row.Item("DeA_Kod") & """;""" & row.Item("SrA_WartoscTxt") & """;" & "0"
+                ' Each field is wrapped in double quotes, with its own quotes doubled, and separated
+                ' by ';'. The last column is always "0", so these files match the vertical import
+                ' layout and do not overwrite existing values when imported.
+                napis = "" & """" & row.Item("Wyp_NrInwent").ToString.Replace("""", """""") & """;""" & row.Item("DeA_Kod").ToString.Replace("""", """""") & """;""" & row.Item("SrA_WartoscTxt").ToString.Replace("""", """""") & """;" & "0"
 
                 If napis.Trim <> "" Then
                     file.WriteLine(napis)
@@ -346,6 +347,7 @@ Module GenerujDokumenty
             Return True
 
         Catch ex As Exception
+            If file IsNot Nothing Then file.Close()
             _Bledy_Obsluga_Komunikatow_Catch("#CBłąd eksportu!", ex, JK_Funkcje_Graficzne._Tlo.Czerwone, JK_Funkcje_Graficzne._Ikona.Blad)
             Return False
         End Try
@@ -361,6 +363,7 @@ Module GenerujDokumenty
             Komun("#PWersja demo eksportuje tylko 5 środków trwałych posiadających atrybuty!")
         End If
 
+        Dim file As IO.StreamWriter = Nothing
         Try
 
             Dim kodowanie As System.Text.Encoding = System.Text.Encoding.Default
@@ -373,7 +376,7 @@ Module GenerujDokumenty
 
             Dim napis As String = ""
             Dim fnapis As String = JK_LastChar(Rejestr_Odczytaj("Ścieżka do folderu plików eksportu", False), "\")
-            Dim file As New IO.StreamWriter((fnapis & "SrodkiTrwale_" & Format(Now(), "yyyyMMdd_HHmmss") & ".csv").ToString, False, kodowanie)
+            file = New IO.StreamWriter((fnapis & "SrodkiTrwale_" & Format(Now(), "yyyyMMdd_HHmmss") & ".csv").ToString, False, kodowanie)
             napis = "Kod;Atrybut;Wartosc;Aktualizuj"
             file.WriteLine(napis)
             file.Flush()
@@ -397,7 +400,7 @@ Module GenerujDokumenty
             For Each row As DataRow In pozycje.Rows
                 ile = ile + 1
                 Komun("     Środek trwały:" & row.Item("SrT_NrInwent") & "   atrybutut:" & row.Item("DeA_Kod"))
-                napis = "" & """" & row.Item("SrT_NrInwent") & """;""" & row.Item("DeA_Kod") & """;""" & row.Item("SrA_WartoscTxt") & """;" & "0"
+                napis = "" & """" & row.Item("SrT_NrInwent").ToString.Replace("""", """""") & """;""" & row.Item("DeA_Kod").ToString.Replace("""", """""") & """;""" & row.Item("SrA_WartoscTxt").ToString.Replace("""", """""") & """;" & "0"
 
                 If napis.Trim <> "" Then
                     file.WriteLine(napis)
@@ -419,6 +422,7 @@ Module GenerujDokumenty
             Return True
 
         Catch ex As Exception
+            If file IsNot Nothing Then file.Close()
             _Bledy_Obsluga_Komunikatow_Catch("#CBłąd eksportu!", ex, JK_Funkcje_Graficzne._Tlo.Czerwone, JK_Funkcje_Graficzne._Ikona.Blad)
             Return False
         End Try
@@ -435,6 +439,7 @@ Module GenerujDokumenty
         End If
 
 
+        Dim file As IO.StreamWriter = Nothing
         Try
 
             Dim kodowanie As System.Text.Encoding = System.Text.Encoding.Default
@@ -447,7 +452,7 @@ Module GenerujDokumenty
 
             Dim napis As String = ""
             Dim fnapis As String = JK_LastChar(Rejestr_Odczytaj("Ścieżka do folderu plików eksportu", False), "\")
-            Dim file As New IO.StreamWriter((fnapis & "Kontrahenci_" & Format(Now(), "yyyyMMdd_HHmmss") & ".csv").ToString, False, kodowanie)
+            file = New IO.StreamWriter((fnapis & "Kontrahenci_" & Format(Now(), "yyyyMMdd_HHmmss") & ".csv").ToString, False, kodowanie)
             napis = "Kod;Atrybut;Wartosc;Aktualizuj"
             file.WriteLine(napis)
             file.Flush()
@@ -478,7 +483,7 @@ Module GenerujDokumenty
             For Each row As DataRow In pozycje.Rows
                 ile = ile + 1
                 Komun("     Kontrahent:" & row.Item("Knt_Kod") & "   atrybutut:" & row.Item("DeA_Kod"))
-                napis = "" & """" & row.Item("Knt_Kod") & """;""" & row.Item("DeA_Kod") & """;""" & row.Item("KnA_WartoscTxt") & """;" & "0"
+                napis = "" & """" & row.Item("Knt_Kod").ToString.Replace("""", """""") & """;""" & row.Item("DeA_Kod").ToString.Replace("""", """""") & """;""" & row.Item("KnA_WartoscTxt").ToString.Replace("""", """""") & """;" & "0"
 
                 If napis.Trim <> "" Then
                     file.WriteLine(napis)
@@ -500,6 +505,7 @@ Module GenerujDokumenty
             Return True
 
         Catch ex As Exception
+            If file IsNot Nothing Then file.Close()
             _Bledy_Obsluga_Komunikatow_Catch("#CBłąd eksportu!", ex, JK_Funkcje_Graficzne._Tlo.Czerwone, JK_Funkcje_Graficzne._Ikona.Blad)
             Return False
         End Try
@@ -515,6 +521,7 @@ Module GenerujDokumenty
             Komun("#PWersja demo eksportuje tylko 5 towarów posiadających atrybuty!")
         End If
 
+        Dim file As IO.StreamWriter = Nothing
         Try
 
             Dim kodowanie As System.Text.Encoding = System.Text.Encoding.Default
@@ -527,7 +534,7 @@ Module GenerujDokumenty
 
             Dim napis As String = ""
             Dim fnapis As String = JK_LastChar(Rejestr_Odczytaj("Ścieżka do folderu plików eksportu", False), "\")
-            Dim file As New IO.StreamWriter((fnapis & "Towary_" & Format(Now(), "yyyyMMdd_HHmmss") & ".csv").ToString, False, kodowanie)
+            file = New IO.StreamWriter((fnapis & "Towary_" & Format(Now(), "yyyyMMdd_HHmmss") & ".csv").ToString, False, kodowanie)
             napis = "Kod;Atrybut;Wartosc;Nazwa towaru"
             file.WriteLine(napis)
             file.Flush()
@@ -562,7 +569,7 @@ Module GenerujDokumenty
                 For Each row As DataRow In pozycje.Rows
                     ile = ile + 1
                     Komun("     Towar:" & row.Item("Twr_Kod") & "   atrybutut:" & row.Item("DeA_Kod"))
-                    napis = "" & """" & row.Item("Twr_Kod") & """;""" & row.Item("DeA_Kod") & """;""" & row.Item("TwA_WartoscTxt") & """;" & "0"
+                    napis = "" & """" & row.Item("Twr_Kod").ToString.Replace("""", """""") & """;""" & row.Item("DeA_Kod").ToString.Replace("""", """""") & """;""" & row.Item("TwA_WartoscTxt").ToString.Replace("""", """""") & """;" & "0"
 
                     If napis.Trim <> "" Then
                         file.WriteLine(napis)
@@ -593,7 +600,7 @@ Module GenerujDokumenty
                 For Each row As DataRow In pozycje.Rows
                     ile = ile + 1
                     Komun("     Towar:" & row.Item("Twr_Kod") & "   atrybutut:" & row.Item("DeA_Kod"))
-                    napis = "" & """" & row.Item("Twr_Kod") & """;""" & row.Item("DeA_Kod") & """;""" & row.Item("TwA_WartoscTxt") & """;" & "0"
+                    napis = "" & """" & row.Item("Twr_Kod").ToString.Replace("""", """""") & """;""" & row.Item("DeA_Kod").ToString.Replace("""", """""") & """;""" & row.Item("TwA_WartoscTxt").ToString.Replace("""", """""") & """;" & "0"
 
                     If napis.Trim <> "" Then
                         file.WriteLine(napis)
@@ -617,6 +624,7 @@ Module GenerujDokumenty
             Return True
 
         Catch ex As Exception
+            If file IsNot Nothing Then file.Close()
             _Bledy_Obsluga_Komunikatow_Catch("#CBłąd eksportu!", ex, JK_Funkcje_Graficzne._Tlo.Czerwone, JK_Funkcje_Graficzne._Ikona.Blad)
             Return False
         End Try
