@@ -21,17 +21,18 @@ Module Module1
                 ' Demo mode reads only the first 5 rows. The sheet must be named Atrybuty, and
                 ' HDR=YES takes column names from its first row.
                 Dim _xCmd As String = "SELECT " & IIf(demo, " TOP  5 ", "") & " * FROM [" & "Atrybuty" & "$] "
-                Dim Sql_Connection As OleDb.OleDbConnection = _
+                Using Sql_Connection As OleDb.OleDbConnection = _
                     New OleDb.OleDbConnection(_Connection_to_File)
-                Sql_Connection.Open()
-                Dim Sql_Command As OleDb.OleDbCommand = New OleDb.OleDbCommand(_xCmd, Sql_Connection)
-                Dim Sql_Adapter As OleDb.OleDbDataAdapter = _
-                    New OleDb.OleDbDataAdapter(Sql_Command)
-                Sql_Adapter.Fill(_DT_XLS)
-                Sql_Adapter.Dispose()
-                Sql_Command.Dispose()
-                Sql_Connection.Close()
-                Sql_Connection.Dispose()
+                    Sql_Connection.Open()
+                    Dim Sql_Command As OleDb.OleDbCommand = New OleDb.OleDbCommand(_xCmd, Sql_Connection)
+                    Dim Sql_Adapter As OleDb.OleDbDataAdapter = _
+                        New OleDb.OleDbDataAdapter(Sql_Command)
+                    Sql_Adapter.Fill(_DT_XLS)
+                    Sql_Adapter.Dispose()
+                    Sql_Command.Dispose()
+                    Sql_Connection.Close()
+                    Sql_Connection.Dispose()
+                End Using
                 res = _DT_XLS
             Catch ex As Exception
                 Komun("#CBłąd " + ex.Message)
