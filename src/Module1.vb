@@ -64,26 +64,26 @@ Module Module1
                         Try
                             ' A "#" in the header is turned back into "." to match the DeA_Kod
                             ' stored in Optima.
-                            GenerujDokumenty.Atrybut = CType(GenerujDokumenty.Atrybuty, CDNBase.IAdoCollection).Item("DeA_Kod='" + XXX.ColumnName.Trim.Replace("#", ".").Replace("'", "''") + "'")
-                            GenerujDokumenty.KntAtrybuty = CType(GenerujDokumenty.Kontrahent, CDNHeal.IKontrahent).Atrybuty
+                            GenerujDokumenty.Atrybut = GenerujDokumenty.Atrybuty.Item("DeA_Kod='" + XXX.ColumnName.Trim.Replace("#", ".").Replace("'", "''") + "'")
+                            GenerujDokumenty.KntAtrybuty = GenerujDokumenty.Kontrahent.Atrybuty
                             ' A value of TAK always adds another attribute entry, even if one
                             ' already exists. Otherwise the existing entry is updated.
                             If GenerujDokumenty.__Data.Columns.Contains("DodajKolejny") = True AndAlso Not IsDBNull(_rw.Item("DodajKolejny")) AndAlso _rw.Item("DodajKolejny").ToString.ToUpper.Trim = "TAK" Then
 
                                 GenerujDokumenty.KntAtrybut = GenerujDokumenty.KntAtrybuty.AddNew()
                                 GenerujDokumenty.KntAtrybut.DefAtrybut = GenerujDokumenty.Atrybut
-                                GenerujDokumenty.KntAtrybut.DeAID = CType(GenerujDokumenty.Atrybut, CDNTwrb1.IDefAtrybut).ID
+                                GenerujDokumenty.KntAtrybut.DeAID = GenerujDokumenty.Atrybut.ID
                             Else
 
                                 Try
                                     ' The lookup throws when the customer has no entry for this
                                     ' definition, so the Catch creates one.
-                                    GenerujDokumenty.KntAtrybut = GenerujDokumenty.KntAtrybuty.Item(" KnA_DeAID = " & CType(GenerujDokumenty.Atrybut, CDNTwrb1.IDefAtrybut).ID)
+                                    GenerujDokumenty.KntAtrybut = GenerujDokumenty.KntAtrybuty.Item(" KnA_DeAID = " & GenerujDokumenty.Atrybut.ID)
                                 Catch ex As Exception
-                                    Komun("#P        dodaję atrybut (bo brakowało):" + CType(GenerujDokumenty.Atrybut, CDNTwrb1.IDefAtrybut).Kod)
+                                    Komun("#P        dodaję atrybut (bo brakowało):" + GenerujDokumenty.Atrybut.Kod)
                                     GenerujDokumenty.KntAtrybut = GenerujDokumenty.KntAtrybuty.AddNew()
                                     GenerujDokumenty.KntAtrybut.DefAtrybut = GenerujDokumenty.Atrybut
-                                    GenerujDokumenty.KntAtrybut.DeAID = CType(GenerujDokumenty.Atrybut, CDNTwrb1.IDefAtrybut).ID
+                                    GenerujDokumenty.KntAtrybut.DeAID = GenerujDokumenty.Atrybut.ID
                                 End Try
 
                             End If

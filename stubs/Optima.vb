@@ -101,11 +101,6 @@ Namespace CDNBase
 
     End Class
 
-    Public Interface IAdoCollection
-        Function Item(Filtr As Object) As Object
-        Function AddNew(Optional Obiekt As Object = Nothing) As Object
-    End Interface
-
     ''' <summary>The rows of one table; under a parent, those whose columns in Warunki hold the
     ''' parent's key (and, for contractors, the subject type).</summary>
     Public MustInherit Class AdoKolekcja
@@ -115,9 +110,8 @@ Namespace CDNBase
 
     Public Class AdoCollection(Of T As {AdoObject, New})
         Inherits AdoKolekcja
-        Implements IAdoCollection
 
-        Public Function Item(Filtr As Object) As Object Implements IAdoCollection.Item
+        Public Function Item(Filtr As Object) As Object
             Dim obiekt As New T With {.Sesja = Sesja}
             Dim sql As String = "SELECT " & obiekt.KolumnaId & " FROM " & obiekt.Tabela & " WHERE "
             For Each w In Warunki
@@ -129,7 +123,7 @@ Namespace CDNBase
             Return obiekt
         End Function
 
-        Public Function AddNew(Optional Obiekt As Object = Nothing) As Object Implements IAdoCollection.AddNew
+        Public Function AddNew(Optional Obiekt As Object = Nothing) As Object
             Dim nowy As New T With {.Sesja = Sesja}
             Dim sql As String = "INSERT INTO " & nowy.Tabela & " DEFAULT VALUES"
             If Warunki.Count > 0 Then sql = "INSERT INTO " & nowy.Tabela & " (" & String.Join(", ", Warunki.Keys) & ") VALUES (@" & String.Join(", @", Warunki.Keys) & ")"
@@ -175,26 +169,14 @@ End Namespace
 
 Namespace CDNTwrb1
 
-    Public Interface IDefAtrybut
-        ReadOnly Property ID As Integer
-        ReadOnly Property Kod As String
-    End Interface
-
     Public Class DefAtrybut
         Inherits CDNBase.AdoObject
-        Implements IDefAtrybut
 
         Public Sub New()
             MyBase.New("CDN.DefAtrybuty", "DeA_DeAId", "DeA")
         End Sub
 
-        Private ReadOnly Property IDefAtrybut_ID As Integer Implements IDefAtrybut.ID
-            Get
-                Return ID
-            End Get
-        End Property
-
-        Public ReadOnly Property Kod As String Implements IDefAtrybut.Kod
+        Public ReadOnly Property Kod As String
             Get
                 Return Pole("Kod").ToString
             End Get
@@ -357,20 +339,15 @@ End Namespace
 
 Namespace CDNHeal
 
-    Public Interface IKontrahent
-        ReadOnly Property Atrybuty As CDNTwrb1.KntAtrybuty
-    End Interface
-
     Public Class Kontrahent
         Inherits CDNBase.AdoObject
-        Implements IKontrahent
 
         Public Sub New()
             MyBase.New("CDN.Kontrahenci", "Knt_KntId", "Knt")
         End Sub
 
         ''' <summary>The contractor's attributes: subject type 1 (contractor), its id.</summary>
-        Public ReadOnly Property Atrybuty As CDNTwrb1.KntAtrybuty Implements IKontrahent.Atrybuty
+        Public ReadOnly Property Atrybuty As CDNTwrb1.KntAtrybuty
             Get
                 Return Podrzedne(Of CDNTwrb1.KntAtrybuty)("KnA_PodmiotId", "KnA_PodmiotTyp")
             End Get
