@@ -56,15 +56,15 @@ Module Module1
                 ' filter. If no customer matches, the outer Catch logs it and moves to the next
                 ' row.
                 GenerujDokumenty.Kontrahent = JK_OPT_Sesja.CreateObject("CDN.Kontrahenci").Item("Knt_Kod='" + _rw.Item("Kod").ToString.Trim.ToUpper.Replace("'", "''") + "'")
-                For Each XXX As DataColumn In GenerujDokumenty.__Data.Columns
+                For Each col As DataColumn In GenerujDokumenty.__Data.Columns
                     Module_JK_Licencja._Czy_Wersja_Demo = Module_JK_Licencja._Czy_Wersja_Demo
                     ' The key column and the DodajKolejny flag column are not attributes. The
                     ' comparison ignores case and surrounding spaces.
-                    If XXX.ColumnName.ToUpper.Trim <> "KOD" And XXX.ColumnName.ToUpper.Trim <> "DodajKolejny".ToUpper Then
+                    If col.ColumnName.ToUpper.Trim <> "KOD" And col.ColumnName.ToUpper.Trim <> "DodajKolejny".ToUpper Then
                         Try
                             ' A "#" in the header is turned back into "." to match the DeA_Kod
                             ' stored in Optima.
-                            GenerujDokumenty.Atrybut = GenerujDokumenty.Atrybuty.Item("DeA_Kod='" + XXX.ColumnName.Trim.Replace("#", ".").Replace("'", "''") + "'")
+                            GenerujDokumenty.Atrybut = GenerujDokumenty.Atrybuty.Item("DeA_Kod='" + col.ColumnName.Trim.Replace("#", ".").Replace("'", "''") + "'")
                             GenerujDokumenty.KntAtrybuty = GenerujDokumenty.Kontrahent.Atrybuty
                             ' A value of TAK always adds another attribute entry, even if one
                             ' already exists. Otherwise the existing entry is updated.
@@ -88,12 +88,12 @@ Module Module1
 
                             End If
 
-                            GenerujDokumenty.KntAtrybut.Wartosc = _rw.Item(XXX.ColumnName.Trim).ToString.Trim
+                            GenerujDokumenty.KntAtrybut.Wartosc = _rw.Item(col.ColumnName.Trim).ToString.Trim
                             Czy_Dodac_atr = True
-                            Komun("#NOK!     atrybut: " + XXX.ColumnName.Trim + "    wartość: " + _rw.Item(XXX.ColumnName.Trim).ToString.Trim)
+                            Komun("#NOK!     atrybut: " + col.ColumnName.Trim + "    wartość: " + _rw.Item(col.ColumnName.Trim).ToString.Trim)
                         Catch ex As Exception
                             ' Any failure in this block is logged as a missing definition.
-                            Komun("#C        Brak definicji atrybutu:" + XXX.ColumnName.Trim)
+                            Komun("#C        Brak definicji atrybutu:" + col.ColumnName.Trim)
                         End Try
                     End If
                 Next
