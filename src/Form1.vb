@@ -150,7 +150,7 @@ Public Class Form1
     ''' failure, such as a missing file or no program registered for .xls, is ignored without a
     ''' message. The other sample links below follow the same rule.
     ''' </summary>
-    Private Sub LinkLabel1_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles LinkLabel_Towary_Pionowo.LinkClicked
+    Private Sub LinkLabel_Towary_Pionowo_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles LinkLabel_Towary_Pionowo.LinkClicked
         Try
             Dim sciezka As String = JK_LastChar(My.Application.Info.DirectoryPath, "\") + "JK_OPT_Atrybuty.xls"
             Process.Start(sciezka)
@@ -159,7 +159,7 @@ Public Class Form1
         End Try
     End Sub
 
-    Private Sub LinkLabel2_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles LinkLabel_Towary_Poziomo.LinkClicked
+    Private Sub LinkLabel_Towary_Poziomo_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles LinkLabel_Towary_Poziomo.LinkClicked
         Try
             Dim sciezka As String = JK_LastChar(My.Application.Info.DirectoryPath, "\") + "JK_OPT_Atrybuty_Poziomo.xls"
             Process.Start(sciezka)
@@ -168,7 +168,7 @@ Public Class Form1
         End Try
     End Sub
 
-    Private Sub LinkLabel3_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles LinkLabel_Pozycje_Listy.LinkClicked
+    Private Sub LinkLabel_Pozycje_Listy_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles LinkLabel_Pozycje_Listy.LinkClicked
         Try
             Dim sciezka As String = JK_LastChar(My.Application.Info.DirectoryPath, "\") + "JK_OPT_Atrybuty_Lista.xls"
             Process.Start(sciezka)
@@ -177,7 +177,7 @@ Public Class Form1
         End Try
     End Sub
 
-    Private Sub LinkLabel4_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles LinkLabel_Towaru_Kontrahenta.LinkClicked
+    Private Sub LinkLabel_Towaru_Kontrahenta_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles LinkLabel_Towaru_Kontrahenta.LinkClicked
         Try
             Dim sciezka As String = JK_LastChar(My.Application.Info.DirectoryPath, "\") + "JK_OPT_Atrybuty_Kontrahenta_Poziomo.xls"
             Process.Start(sciezka)
