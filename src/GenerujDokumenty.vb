@@ -292,7 +292,7 @@ Module GenerujDokumenty
             ' The name includes the time down to the second, and the writer does not append. Two
             ' exports of the same kind in the same second share one file, and the second replaces
             ' the first.
-            file = New IO.StreamWriter((fnapis & "Wyposazenie_" & Format(Now(), "yyyyMMdd_HHmmss") & ".csv").ToString, False, kodowanie)
+            file = New IO.StreamWriter(fnapis & "Wyposazenie_" & Format(Now(), "yyyyMMdd_HHmmss") & ".csv", False, kodowanie)
             napis = "Kod;Atrybut;Wartosc;Aktualizuj"
             file.WriteLine(napis)
             file.Flush()
@@ -376,7 +376,7 @@ Module GenerujDokumenty
 
             Dim napis As String = ""
             Dim fnapis As String = JK_LastChar(Rejestr_Odczytaj("Ścieżka do folderu plików eksportu", False), "\")
-            file = New IO.StreamWriter((fnapis & "SrodkiTrwale_" & Format(Now(), "yyyyMMdd_HHmmss") & ".csv").ToString, False, kodowanie)
+            file = New IO.StreamWriter(fnapis & "SrodkiTrwale_" & Format(Now(), "yyyyMMdd_HHmmss") & ".csv", False, kodowanie)
             napis = "Kod;Atrybut;Wartosc;Aktualizuj"
             file.WriteLine(napis)
             file.Flush()
@@ -452,7 +452,7 @@ Module GenerujDokumenty
 
             Dim napis As String = ""
             Dim fnapis As String = JK_LastChar(Rejestr_Odczytaj("Ścieżka do folderu plików eksportu", False), "\")
-            file = New IO.StreamWriter((fnapis & "Kontrahenci_" & Format(Now(), "yyyyMMdd_HHmmss") & ".csv").ToString, False, kodowanie)
+            file = New IO.StreamWriter(fnapis & "Kontrahenci_" & Format(Now(), "yyyyMMdd_HHmmss") & ".csv", False, kodowanie)
             napis = "Kod;Atrybut;Wartosc;Aktualizuj"
             file.WriteLine(napis)
             file.Flush()
@@ -534,16 +534,13 @@ Module GenerujDokumenty
 
             Dim napis As String = ""
             Dim fnapis As String = JK_LastChar(Rejestr_Odczytaj("Ścieżka do folderu plików eksportu", False), "\")
-            file = New IO.StreamWriter((fnapis & "Towary_" & Format(Now(), "yyyyMMdd_HHmmss") & ".csv").ToString, False, kodowanie)
+            file = New IO.StreamWriter(fnapis & "Towary_" & Format(Now(), "yyyyMMdd_HHmmss") & ".csv", False, kodowanie)
             napis = "Kod;Atrybut;Wartosc;Nazwa towaru"
             file.WriteLine(napis)
             file.Flush()
 
 
             Dim ile As Integer = 0
-
-
-            Dim t As CDNTwrb1.Towary = JK_OPT_Sesja.CreateObject("CDN.Towary")
 
 
             If Filtr_Twr_export.Trim <> "" Then
@@ -1060,7 +1057,7 @@ Module GenerujDokumenty
                         Komun("        atrybut:" & col.ColumnName.Trim & "    wartość:" & row.Item(col.ColumnName.Trim).ToString.Trim)
                         Try
 
-                            atrybutDef = Atrybuty.Item("DeA_Typ = 3 and DeA_Kod='" & col.ColumnName.ToString.Trim.Replace("'", "''") & "'")
+                            atrybutDef = Atrybuty.Item("DeA_Typ = 3 and DeA_Kod='" & col.ColumnName.Trim.Replace("'", "''") & "'")
 
                             Try
                                 SrodekTrwaly_Atrybut = SrodekTrwaly_Atrybuty.Item("SrA_DeAId=" & atrybutDef.ID)
@@ -1253,7 +1250,7 @@ Module GenerujDokumenty
                         Komun("        atrybut:" & col.ColumnName.Trim & "    wartość:" & row.Item(col.ColumnName.Trim).ToString.Trim)
                         Try
 
-                            atrybutDef = Atrybuty.Item("DeA_Typ = 3 and DeA_Kod='" & col.ColumnName.ToString.Trim.Replace("'", "''") & "'")
+                            atrybutDef = Atrybuty.Item("DeA_Typ = 3 and DeA_Kod='" & col.ColumnName.Trim.Replace("'", "''") & "'")
 
                             Try
                                 Wyposazenie_Atrybut = Wyposazenie_Atrybuty.Item("SrA_DeAId=" & atrybutDef.ID)
@@ -1451,7 +1448,7 @@ Module GenerujDokumenty
                         Komun("        atrybut:" & col.ColumnName.Trim & "    wartość:" & row.Item(col.ColumnName.Trim).ToString.Trim)
                         Try
 
-                            atrybutDef = Atrybuty.Item("DeA_Typ = 2 and DeA_Kod='" & col.ColumnName.ToString.Trim.Replace("'", "''") & "'")
+                            atrybutDef = Atrybuty.Item("DeA_Typ = 2 and DeA_Kod='" & col.ColumnName.Trim.Replace("'", "''") & "'")
 
                             Try
 
